@@ -144,9 +144,9 @@ Namespace QBPOS
                             QBPOSComputerName = FoundCompuer
                             QBPOSCompanyName = FoundCompany
                             QBPOSVersion = FoundVersion
-                            setAppSetting("QBComputerName", FoundCompuer)
-                            setAppSetting("QBCompanyName", FoundCompany)
-                            setAppSetting("QBVersion", FoundVersion)
+                            setAppSetting("ComputerName", FoundCompuer)
+                            setAppSetting("CompanyName", FoundCompany)
+                            setAppSetting("VersionNumber", FoundVersion)
                             My.Settings.Save()
                             ServerConnectLocal = True
                         Else
