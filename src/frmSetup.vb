@@ -3,17 +3,17 @@ Imports System.IO.Ports
 
 ''' <summary>
 ''' Loads stored settings into the controls on first show and writes them back on Save. Save and
-''' Cancel both only hide the form.
+''' Cancel both hide the form; Cancel loads the stored settings back first.
 ''' </summary>
 Public Class frmSetup
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Try
+            ' With no port selected this throws before anything is saved, and the form stays open.
+            Dim strPortName As String = cbSerialPort.SelectedItem.ToString()
             Call setAppSetting("ComputerName", txtComputerName.Text)
             Call setAppSetting("CompanyName", txtCompanyName.Text)
             Call setAppSetting("VersionNumber", txtVersionNumber.Text)
-            ' With no port selected this throws, so the three settings above are already saved and
-            ' the form stays open.
-            Call setAppSetting("PortName", cbSerialPort.SelectedItem.ToString())
+            Call setAppSetting("PortName", strPortName)
             Call setAppSetting("SearchUOMAltVendors", chkSearchUOMAltVendors.Checked)
 
             Call setAppSetting("ValidateChecksums", chkValidateChecksums.Checked)
@@ -28,8 +28,8 @@ Public Class frmSetup
             Call setAppSetting("UseUnrecognizedScans", chkUseUnrecognizedScans.Checked)
             Call setAppSetting("unrecognizedScanItemNumber", txtunrecognizedScanItemNumber.Text)
 
-            ' Hiding keeps this instance, and Load runs only on first show. On reopen the controls
-            ' keep their last values, even after Cancel.
+            ' Hiding keeps this instance, and Load runs only on first show; Cancel loads the saved
+            ' values again, so a reopened form shows what is saved.
             Me.Hide()
         Catch ex As Exception
             Call WriteErrorLog(" ---cmdSave.Click() --- " & ex.Message, "Error")
@@ -38,6 +38,7 @@ Public Class frmSetup
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        frmSetup_Load(sender, e)
         Me.Hide()
     End Sub
 

@@ -47,8 +47,9 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub SaveWithoutAPortKeepsTheFormOpenAfterSavingThePOSNames()
+    Public Sub SaveWithoutAPortKeepsTheFormOpenAndSavesNothing()
         ResetDataFolder()
+        Dim before As String = File.ReadAllText(ConfigFile)
         Using form As New frmSetup
             form.Show()
             form.cbSerialPort.SelectedIndex = -1
@@ -60,8 +61,7 @@ Public Class FormTests
 
             Assert.True(form.Visible)
         End Using
-        Assert.Equal("Store", getAppSetting("CompanyName"))
-        Assert.Equal("True", getAppSetting("UseOverflowVoucher"))
+        Assert.Equal(before, File.ReadAllText(ConfigFile))
         Assert.Contains(" --- ERROR --- ", File.ReadAllText(Directory.GetFiles(AppDataPath, "SytaTec.*.txt").Single()))
     End Sub
 

@@ -33,6 +33,26 @@ Public Class POSTests
     End Sub
 
     <Fact>
+    Public Sub ServerChosenFromTheListAfterNoIsTestedEachTimeTheListIsShown()
+        WriteServers()
+        Dim configuration As New QBPOSConfiguration()
+        Dim computer As String = "", company As String = "", version As String = ""
+        ' Closed without a choice: the empty names fail the test.
+        Answer(MessageTitle, "No")
+        WhenShown("Select Server", Sub(dialog) dialog.Close())
+        Assert.False(configuration.TestPOSConnection(True, computer, company, version))
+
+        ' The same object shows the list again and waits for the choice.
+        Answer(MessageTitle, "No")
+        WhenShown("Select Server", Sub(dialog)
+                                       CType(dialog.Controls("Groupbox1").Controls("combo1"), ComboBox).SelectedIndex = 1
+                                       Click(dialog, "OK")
+                                   End Sub)
+        Assert.True(configuration.TestPOSConnection(True, computer, company, version))
+        Assert.Equal("Warehouse", company)
+    End Sub
+
+    <Fact>
     Public Sub ConnectionStringIsSplitIntoServerCompanyAndVersion()
         WriteServers()
         Dim communication As New QBPOSCommunication()

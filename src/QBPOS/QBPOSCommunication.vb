@@ -87,11 +87,12 @@ Namespace QBPOS
         End Function
 
         ''' <summary>
-        ''' Uses whatever ConStr holds at the time. The ticket is reused by every request until
-        ''' EndSession.
+        ''' Uses whatever ConStr holds at the time, after ending a session that is still open. The
+        ''' ticket is reused by every request until EndSession.
         ''' </summary>
         Public Sub BeginSession()
             Try
+                If _SessionOpen Then EndSession()
                 SessionTicket = qbposXMLRP.BeginSession(ConStr)
                 _Connected = True
                 _SessionOpen = True

@@ -3,8 +3,8 @@ Imports Interop.QBPOSXMLRPLIB
 Namespace QBPOS
 
     ''' <summary>
-    ''' Finds, tests and picks a point-of-sale server. Finished is set by the dialog's handlers and
-    ''' ends the wait loop in ServerSelectDialog.
+    ''' Finds, tests and picks a point-of-sale server. Finished is cleared by ServerSelectDialog, set
+    ''' by the dialog's handlers and ends the wait loop there.
     ''' </summary>
     Public Class QBPOSConfiguration
 
@@ -99,7 +99,7 @@ Namespace QBPOS
         ''' <summary>
         ''' Looks only at servers whose name matches this computer, ignoring case, and keeps the one
         ''' with the highest version. Settings are saved only after the chosen local server passes
-        ''' TestPOSConnection.
+        ''' TestPOSConnection; a server chosen from the list is tested too.
         ''' </summary>
         Private Function ServerConnectLocal(ByVal AllowSelectDialogOnFail As Boolean, Optional ByRef QBPOSComputerName As String = "", Optional ByRef QBPOSCompanyName As String = "", Optional ByRef QBPOSVersion As String = "") As Boolean
 
@@ -136,7 +136,7 @@ Namespace QBPOS
 
                 If FoundCompuer <> "" Then
                     If MsgBox("A Local QuickBooks Point Of Sale Database has been found: " & vbNewLine & "Computer - " & FoundCompuer & vbNewLine & "Company - " & FoundCompany & vbNewLine & "Version - " & FoundVersion & vbNewLine & vbNewLine & "Select yes to use the local server or select no to choose a server from a list of available servers.", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
-                        ServerConnectLocal = ServerSelectDialog(QBPOSComputerName, QBPOSCompanyName, QBPOSVersion)
+                        ServerConnectLocal = ServerSelectDialog(QBPOSComputerName, QBPOSCompanyName, QBPOSVersion) AndAlso TestPOSConnection(False, QBPOSComputerName, QBPOSCompanyName, QBPOSVersion)
                     Else
                         ' False here means an empty company name fails quietly instead of
                         ' re-entering this search.
@@ -158,7 +158,7 @@ Namespace QBPOS
                     ' a local match, choosing No always opens the list.
                     If AllowSelectDialogOnFail = True Then
                         If MsgBox("Unable to Find a local QB POS Database." & vbNewLine & "Would you like to select a server from a list of available servers?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                            ServerConnectLocal = ServerSelectDialog(QBPOSComputerName, QBPOSCompanyName, QBPOSVersion)
+                            ServerConnectLocal = ServerSelectDialog(QBPOSComputerName, QBPOSCompanyName, QBPOSVersion) AndAlso TestPOSConnection(False, QBPOSComputerName, QBPOSCompanyName, QBPOSVersion)
                         Else
                             ServerConnectLocal = False
                         End If
@@ -224,6 +224,10 @@ Namespace QBPOS
                 xmldoc.LoadXml(aRequestProcessor.POSServers(False))
             Catch ex As Exception
                 MsgBox("Server Load failed, reason: " & ex.Message)
+                Try
+                    W32Process.Kill()
+                Catch
+                End Try
                 ServerSelectDialog = False
                 Exit Function
             End Try
@@ -308,6 +312,7 @@ Namespace QBPOS
             End Try
 
             Try
+                Me.Finished = False
                 SelectServerDialog.Show()
                 SelectServerDialog.Refresh()
                 ' Keeps the dialog responsive while this method waits. Button0_Click or
