@@ -26,7 +26,7 @@ Namespace QBPOS
             Dim strRes As String = ""
             Dim ConStr As String
             Dim retVal As Boolean
-            Dim theRes As String
+            Dim theRequest As String
 
             ' A version alone may be empty; only the computer and company names are required.
             If QBPOSComputerName = "" Or QBPOSCompanyName = "" Then
@@ -50,16 +50,16 @@ Namespace QBPOS
                     theAuthStep = 3
                     strNewTicket = aRequestProcessor.BeginSession(ConStr)
                     theAuthStep = 4
-                    theRes = "<?xml version=""1.0"" encoding=""UTF-8""?><?qbposxml version=""1.0""?>"
-                    theRes &= "<QBPOSXML>"
-                    theRes &= "<ItemInventoryQueryRq>"
+                    theRequest = "<?xml version=""1.0"" encoding=""UTF-8""?><?qbposxml version=""1.0""?>"
+                    theRequest &= "<QBPOSXML>"
+                    theRequest &= "<ItemInventoryQueryRq>"
                     ' One item is enough to prove a query round-trips without loading the
                     ' inventory.
-                    theRes &= "<MaxReturned>1</MaxReturned>"
-                    theRes &= "</ItemInventoryQueryRq>"
-                    theRes &= "</QBPOSXML>"
+                    theRequest &= "<MaxReturned>1</MaxReturned>"
+                    theRequest &= "</ItemInventoryQueryRq>"
+                    theRequest &= "</QBPOSXML>"
                     theAuthStep = 5
-                    strRes = aRequestProcessor.ProcessRequest(strNewTicket, theRes)
+                    strRes = aRequestProcessor.ProcessRequest(strNewTicket, theRequest)
                     theAuthStep = 6
                     aRequestProcessor.EndSession(strNewTicket)
                     theAuthStep = 7
@@ -109,7 +109,7 @@ Namespace QBPOS
                 Dim strServers As String = aRequestProcessor.POSServers(False)
 
                 Dim xmldoc As New Xml.XmlDocument
-                Dim FoundCompuer As String = ""
+                Dim FoundComputer As String = ""
                 Dim FoundCompany As String = ""
                 ' Starts as "0" so the first CInt comparison works; with versions 10 and 11, 11
                 ' wins.
@@ -126,7 +126,7 @@ Namespace QBPOS
                         ' reports it and returns False.
                         If My.Computer.Name.ToLower = POSServer.Item("ServerName").InnerText.ToLower Then
                             If CInt(POSServer.Item("Version").InnerText) > CInt(FoundVersion) Then
-                                FoundCompuer = POSServer.Item("ServerName").InnerText
+                                FoundComputer = POSServer.Item("ServerName").InnerText
                                 FoundCompany = POSServer.Item("CompanyName").InnerText
                                 FoundVersion = POSServer.Item("Version").InnerText
                             End If
@@ -134,17 +134,17 @@ Namespace QBPOS
                     Next
                 End If
 
-                If FoundCompuer <> "" Then
-                    If MsgBox("A Local QuickBooks Point Of Sale Database has been found: " & vbNewLine & "Computer - " & FoundCompuer & vbNewLine & "Company - " & FoundCompany & vbNewLine & "Version - " & FoundVersion & vbNewLine & vbNewLine & "Select yes to use the local server or select no to choose a server from a list of available servers.", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                If FoundComputer <> "" Then
+                    If MsgBox("A Local QuickBooks Point Of Sale Database has been found: " & vbNewLine & "Computer - " & FoundComputer & vbNewLine & "Company - " & FoundCompany & vbNewLine & "Version - " & FoundVersion & vbNewLine & vbNewLine & "Select yes to use the local server or select no to choose a server from a list of available servers.", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                         ServerConnectLocal = ServerSelectDialog(QBPOSComputerName, QBPOSCompanyName, QBPOSVersion) AndAlso TestPOSConnection(False, QBPOSComputerName, QBPOSCompanyName, QBPOSVersion)
                     Else
                         ' False here means an empty company name fails quietly instead of
                         ' re-entering this search.
-                        If TestPOSConnection(False, FoundCompuer, FoundCompany, FoundVersion) Then
-                            QBPOSComputerName = FoundCompuer
+                        If TestPOSConnection(False, FoundComputer, FoundCompany, FoundVersion) Then
+                            QBPOSComputerName = FoundComputer
                             QBPOSCompanyName = FoundCompany
                             QBPOSVersion = FoundVersion
-                            setAppSetting("ComputerName", FoundCompuer)
+                            setAppSetting("ComputerName", FoundComputer)
                             setAppSetting("CompanyName", FoundCompany)
                             setAppSetting("VersionNumber", FoundVersion)
                             My.Settings.Save()
@@ -235,25 +235,25 @@ Namespace QBPOS
             Try
                 ' Matches POSServer elements at any depth, unlike the XPath in ServerConnectLocal.
                 Dim myServers As Xml.XmlNodeList = xmldoc.GetElementsByTagName("POSServer")
-                Dim strSverisonVal As String
+                Dim strServerEntry As String
                 For i As Integer = 0 To myServers.Count - 1
 
-                    strSverisonVal = ""
+                    strServerEntry = ""
                     ' Entry text is "SERVER: x     COMPANY NAME: y     POS VERSION: z".
-                    ' Button0_Click strips these exact labels, so any change here must be made
+                    ' button1_Click strips these exact labels, so any change here must be made
                     ' there too. The order of the child nodes decides the order of the parts.
-                    For Each Ver As Xml.XmlNode In myServers.Item(i).ChildNodes
-                        Select Case Ver.Name
+                    For Each ServerField As Xml.XmlNode In myServers.Item(i).ChildNodes
+                        Select Case ServerField.Name
                             Case "ServerName"
-                                strSverisonVal = "SERVER: " & Ver.InnerText
+                                strServerEntry = "SERVER: " & ServerField.InnerText
                             Case "CompanyName"
-                                strSverisonVal &= "     COMPANY NAME: " & Ver.InnerText
+                                strServerEntry &= "     COMPANY NAME: " & ServerField.InnerText
                             Case "Version"
-                                strSverisonVal &= "     POS VERSION: " & Ver.InnerText
+                                strServerEntry &= "     POS VERSION: " & ServerField.InnerText
                         End Select
                     Next
 
-                    combo1.Items.Add(strSverisonVal)
+                    combo1.Items.Add(strServerEntry)
 
                 Next
             Catch ex As Exception
@@ -282,7 +282,7 @@ Namespace QBPOS
 
             Try
                 ' Hidden boxes carry the choice from the click handler back to the waiting code.
-                ' Their Names must match the lookups in Button0_Click.
+                ' Their Names must match the lookups in button1_Click.
                 txtQBComputerName.Visible = False
                 txtQBComputerName.Location = New Point(1, 1)
                 txtQBComputerName.Name = "txtQBComputerName"
@@ -298,7 +298,7 @@ Namespace QBPOS
                 txtQBVersionNumber.Name = "txtQBVersionNumber"
                 SelectServerDialog.Controls.Add(txtQBVersionNumber)
 
-                AddHandler button1.Click, AddressOf Button0_Click
+                AddHandler button1.Click, AddressOf button1_Click
                 AddHandler SelectServerDialog.FormClosing, AddressOf Form_FormClosing
 
             Catch ex As Exception
@@ -315,7 +315,7 @@ Namespace QBPOS
                 Me.Finished = False
                 SelectServerDialog.Show()
                 SelectServerDialog.Refresh()
-                ' Keeps the dialog responsive while this method waits. Button0_Click or
+                ' Keeps the dialog responsive while this method waits. button1_Click or
                 ' Form_FormClosing sets Finished.
                 Do Until Me.Finished = True
                     System.Windows.Forms.Application.DoEvents()
@@ -338,7 +338,7 @@ Namespace QBPOS
         ''' Store     POS VERSION: 11" becomes "POS1~Store~11". An entry with fewer than three parts
         ''' throws on the index.
         ''' </summary>
-        Private Sub Button0_Click(ByVal sender As Object, ByVal e As EventArgs)
+        Private Sub button1_Click(ByVal sender As Object, ByVal e As EventArgs)
 
             Dim myButton As Button = CType(sender, Button)
             ' The button was added to the form itself, not to the group box, so its Parent is the
