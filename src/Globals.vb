@@ -29,23 +29,13 @@ Module Globals
     ''' </summary>
     Private Sub WriteLocalLog(ByVal LogMessage As String, Optional ByVal LogSeverity As String = "Info")
 
-        'try
         Try
-
-            'initialize
-            Dim Severity As String = String.Empty
-
-            'Copy the severity text
-            Severity = LogSeverity.ToString
-
-            'Our error directory
-            Dim strDir As String = String.Empty
 
             'Our error file name
             Dim strFile As String = String.Format("SytaTec.{0}.{1:0000}-{2:00}-{3:00}.txt", GetAssemblyVersion, Now.Year, Now.Month, Now.Day)
 
-            'Get common application data path
-            strDir = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\AlroLor\HandHeld\"
+            'Our error directory: the common application data path
+            Dim strDir As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\AlroLor\HandHeld\"
 
             ' The directory ends in a backslash, so plain joining works. Version and zero-padded
             ' date in the name give each version and day its own file, appended one CRLF line per
@@ -56,7 +46,7 @@ Module Globals
             If Not My.Computer.FileSystem.DirectoryExists(strDir) Then My.Computer.FileSystem.CreateDirectory(strDir)
 
             'write to error log
-            My.Computer.FileSystem.WriteAllText(strFullName, String.Format("{0} --- {1} --- {2}{3}", Now.ToString, Severity.ToUpper, LogMessage, vbCrLf), True)
+            My.Computer.FileSystem.WriteAllText(strFullName, String.Format("{0} --- {1} --- {2}{3}", Now.ToString, LogSeverity.ToUpper, LogMessage, vbCrLf), True)
 
         Catch
             'nothing to do if we get an error

@@ -82,8 +82,7 @@ Namespace QBPOS
 
         Private Function getServers() As String
             Dim aRequestProcessor As New RequestProcessor()
-            Dim theServers As String = aRequestProcessor.POSServers(False)
-            Return theServers
+            Return aRequestProcessor.POSServers(False)
         End Function
 
         ''' <summary>
@@ -145,10 +144,10 @@ Namespace QBPOS
             End Get
             Set(ByVal Value As String)
                 ConStr = Value
-                Dim value1 As String() = Value.Split(";"c)
-                _Server = value1(0).Replace("Computer Name=", "")
-                _CompanyFile = value1(1).Replace("Company Data=", "")
-                _Version = Convert.ToByte(value1(2).Replace("Version=", ""))
+                Dim parts As String() = Value.Split(";"c)
+                _Server = parts(0).Replace("Computer Name=", "")
+                _CompanyFile = parts(1).Replace("Company Data=", "")
+                _Version = Convert.ToByte(parts(2).Replace("Version=", ""))
             End Set
         End Property
 

@@ -113,7 +113,7 @@ Namespace QBPOS
                 Dim FoundCompany As String = ""
                 ' Starts as "0" so the first CInt comparison works; with versions 10 and 11, 11
                 ' wins.
-                Dim FoundVersion As String = 0
+                Dim FoundVersion As String = "0"
 
                 xmldoc.LoadXml("<?xml version=""1.0""?>" & strServers)
 
