@@ -24,8 +24,8 @@ Module APP_Config
             doc.XmlResolver = Nothing
             ' Keeps the file's existing indentation and line breaks when it is saved again.
             doc.PreserveWhitespace = True
-            Using sw As New FileStream(AppSettingconfigFilepath, FileMode.Open, FileAccess.Read)
-                doc.Load(sw)
+            Using fs As New FileStream(AppSettingconfigFilepath, FileMode.Open, FileAccess.Read)
+                doc.Load(fs)
             End Using
 
             cnf = doc.GetElementsByTagName(name)
@@ -33,8 +33,8 @@ Module APP_Config
 
             ' Truncate needs the file to exist and empties it before the document is rewritten in
             ' full.
-            Using sw As New FileStream(AppSettingconfigFilepath, FileMode.Truncate, FileAccess.Write)
-                doc.Save(sw)
+            Using fs As New FileStream(AppSettingconfigFilepath, FileMode.Truncate, FileAccess.Write)
+                doc.Save(fs)
             End Using
 
         Catch e As Exception
@@ -51,8 +51,8 @@ Module APP_Config
         Try
             Dim doc As New XmlDocument()
             doc.XmlResolver = Nothing
-            Using sw As New FileStream(AppSettingconfigFilepath, FileMode.Open, FileAccess.Read)
-                doc.Load(sw)
+            Using fs As New FileStream(AppSettingconfigFilepath, FileMode.Open, FileAccess.Read)
+                doc.Load(fs)
             End Using
             Dim cnf As XmlNodeList = doc.GetElementsByTagName(name)
             result = cnf.Item(0).InnerText
